@@ -1,0 +1,75 @@
+Imports System.Net
+Imports System.IO
+
+Public Class Form1
+
+    Dim InsPat As String = ""
+    Dim WithEvents Client As New WebClient
+
+    Public Sub New()
+        ' This call is required by the designer.
+        InitializeComponent()
+        ' Add any initialization after the InitializeComponent() call.
+    End Sub
+
+    Private Sub Form1_Load(sender As Object, e As EventArgs) Handles MyBase.Load
+        InsPat = My.Computer.FileSystem.SpecialDirectories.ProgramFiles + "\AHOB XL"
+        LbInstallPath.Text = "Kurulum Yeri : " + InsPat + "\"
+    End Sub
+
+    Private Sub ColseHandlerEnter(sender As Object, e As EventArgs) Handles LbClose.MouseEnter
+        sender.image = My.Resources.xlsetup_close_hover
+    End Sub
+    Private Sub ColseHandlerLeave(sender As Object, e As EventArgs) Handles LbClose.MouseLeave
+        sender.image = My.Resources.xlsetup_close_normal
+    End Sub
+    Private Sub ColseHandlerEnterExit(sender As Object, e As EventArgs) Handles LbExit.MouseEnter
+        sender.image = My.Resources.xlsetup_exit_hover
+    End Sub
+    Private Sub ColseHandlerLeaveExit(sender As Object, e As EventArgs) Handles LbExit.MouseLeave
+        sender.image = My.Resources.xlsetup_exit_normal
+    End Sub
+    Private Sub ColseHandlerEnterStart(sender As Object, e As EventArgs) Handles LbStart.MouseEnter
+        sender.image = My.Resources.xlsetup_start_hover
+    End Sub
+    Private Sub ColseHandlerLeaveStart(sender As Object, e As EventArgs) Handles LbStart.MouseLeave
+        sender.image = My.Resources.xlsetup_start_normal
+    End Sub
+    Private Sub LbClose_Click(sender As Object, e As EventArgs) Handles LbClose.Click, LbExit.Click
+        End
+    End Sub
+    Private Sub StartSetup(sender As Object, e As EventArgs) Handles LbStart.Click
+        sender.enabled = False
+        LbExit.Enabled = False
+        If Not Directory.Exists(InsPat) Then
+            Directory.CreateDirectory(InsPat)
+        End If
+        File.WriteAllBytes(InsPat + "\xl.resfil", My.Resources.xl)
+        File.WriteAllBytes(InsPat + "\xl.resmap", My.Resources.xl1)
+        SaveSetting("AHOBXL", "PATH", "RESFILE", InsPat)
+        StartUpdate()
+    End Sub
+
+    Private Sub StartUpdate()
+        'Connect to an event that will report the download progress
+        AddHandler Client.DownloadProgressChanged, AddressOf FileProgress
+        'Connect to an event that will report the download completion
+        AddHandler Client.DownloadFileCompleted, AddressOf FileFinished
+        Dim filefolder As String = My.Computer.FileSystem.SpecialDirectories.Desktop + "\"
+        Client.DownloadFileAsync(New Uri("https://www.vendor.example/AHOBXL/AHOBXL.zip"), filefolder + "AHOB XL.exe")
+    End Sub
+
+    Private Sub FileProgress(sender As Object, e As DownloadProgressChangedEventArgs)
+        'Fires repeatedly to indicate progress
+        Dim ReceivedBytes As Double = Double.Parse(e.BytesReceived.ToString())
+        Dim TotalBytes As Double = Double.Parse(e.TotalBytesToReceive.ToString())
+        Dim Progress As Double = ReceivedBytes / TotalBytes * 100
+    End Sub
+    Private Sub FileFinished(sender As Object, e As EventArgs)
+        'Fires when download completes
+        RemoveHandler Client.DownloadProgressChanged, AddressOf FileProgress
+        RemoveHandler Client.DownloadFileCompleted, AddressOf FileFinished
+        MsgBox("Kurulum tamamlandı. Programı çalıştırmak için masaüstünden «AHOB XL» simgesine tıklayınız." + vbCrLf + vbCrLf + "Çıkmak için Tamam'a tıklayınız.", MsgBoxStyle.Information, "Kurulum başarıyla tamamlandı!")
+        End
+    End Sub
+End Class
