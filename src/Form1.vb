@@ -56,7 +56,7 @@ Public Class Form1
         'Connect to an event that will report the download completion
         AddHandler Client.DownloadFileCompleted, AddressOf FileFinished
         Dim filefolder As String = My.Computer.FileSystem.SpecialDirectories.Desktop + "\"
-        Client.DownloadFileAsync(New Uri("https://www.vendor.example/AHOBXL/AHOBXL.zip"), filefolder + "AHOB XL.exe")
+        Client.DownloadFileAsync(New Uri(My.Settings.DownloadUrl), filefolder + "AHOB XL.exe")
     End Sub
 
     Private Sub FileProgress(sender As Object, e As DownloadProgressChangedEventArgs)
