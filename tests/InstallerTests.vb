@@ -116,10 +116,10 @@ Public Class InstallerTests
         File.WriteAllText(config, Regex.Replace(File.ReadAllText(config), "<value>[^<]*</value>", $"<value>http://127.0.0.1:{port}/AHOBXL/AHOBXL.zip</value>"))
         Dim folder As String = Path.Combine(FileIO.SpecialDirectories.ProgramFiles, "AHOB XL")
         If Directory.Exists(folder) Then Directory.Delete(folder, True)
-        Try : DeleteSetting("AHOBXL") : Catch ex As ArgumentException : End Try
+        Try : DeleteSetting("AHOBXL") : Catch ex As ArgumentException : End Try ' so that the setting read back is this setup's
         Dim server As Process = Run(New ProcessStartInfo("mono", $"""{Path.Combine(Bin, "VendorServer.exe")}"" ""{served}"" {port}") With {.RedirectStandardOutput = True})
         server.StandardOutput.ReadLine()
-        For run As Integer = 1 To 2
+        For round As Integer = 1 To 2 ' the second time the install folder is already there
             Dim installer As Process = StartInstaller(desktop)
             ClickAt(680, 400)
             Dim box As String = Xdotool("search --sync --name ""^Kurulum ba""")
