@@ -65,10 +65,14 @@ Public Class Form1
         Dim TotalBytes As Double = Double.Parse(e.TotalBytesToReceive.ToString())
         Dim Progress As Double = ReceivedBytes / TotalBytes * 100
     End Sub
-    Private Sub FileFinished(sender As Object, e As EventArgs)
-        'Fires when download completes
+    Private Sub FileFinished(sender As Object, e As ComponentModel.AsyncCompletedEventArgs)
+        'Fires when download completes, fails or is cancelled
         RemoveHandler Client.DownloadProgressChanged, AddressOf FileProgress
         RemoveHandler Client.DownloadFileCompleted, AddressOf FileFinished
+        If e.Cancelled OrElse e.Error IsNot Nothing Then
+            MsgBox("Program indirilemedi, kurulum tamamlanamadı." + vbCrLf + vbCrLf + "Çıkmak için Tamam'a tıklayınız.", MsgBoxStyle.Critical, "Kurulum başarısız oldu!")
+            End
+        End If
         MsgBox("Kurulum tamamlandı. Programı çalıştırmak için masaüstünden «AHOB XL» simgesine tıklayınız." + vbCrLf + vbCrLf + "Çıkmak için Tamam'a tıklayınız.", MsgBoxStyle.Information, "Kurulum başarıyla tamamlandı!")
         End
     End Sub

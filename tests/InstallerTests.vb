@@ -103,7 +103,7 @@ Public Class InstallerTests
     End Sub
 
     <Fact>
-    Public Sub StartSetupInstallsSavesThePathAndDownloadsFromTheServer()
+    Public Sub StartSetupInstallsSavesThePathDownloadsFromTheServerAndTellsAFailure()
         Dim served As String = NewFolder(), desktop As String = NewFolder()
         Dim program As Byte() = Guid.NewGuid().ToByteArray()
         Directory.CreateDirectory(Path.Combine(served, "AHOBXL"))
@@ -132,5 +132,12 @@ Public Class InstallerTests
             Assert.Equal(program, File.ReadAllBytes(Path.Combine(desktop, "AHOB XL.exe")))
             File.Delete(Path.Combine(desktop, "AHOB XL.exe"))
         Next
+        File.Delete(Path.Combine(served, "AHOBXL", "AHOBXL.zip")) ' the server now answers 404: the setup must say that it failed
+        Dim failing As Process = StartInstaller(desktop)
+        ClickAt(680, 400)
+        Dim failed As String = Xdotool("search --sync --name ""^Kurulum ba""")
+        Assert.Equal("Kurulum başarısız oldu!", Xdotool("getwindowname " & failed))
+        Xdotool($"windowfocus --sync {failed} key Return")
+        Assert.True(failing.WaitForExit(15000))
     End Sub
 End Class
