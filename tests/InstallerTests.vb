@@ -55,6 +55,17 @@ Public Class InstallerTests
         Next
     End Sub
 
+    ' Starts the built program, clicks Start, answers its message box with OK, waits for the end and gives the box's title.
+    Private Function RunSetup(desktop As String) As String
+        Dim installer As Process = StartInstaller(desktop)
+        ClickAt(680, 400)
+        Dim box As String = Xdotool("search --sync --name ""^Kurulum ba""")
+        Dim title As String = Xdotool("getwindowname " & box)
+        Xdotool($"windowfocus --sync {box} key Return")
+        Assert.True(installer.WaitForExit(15000))
+        Return title
+    End Function
+
     Private Shared Function NewFolder() As String
         Return Directory.CreateDirectory(Path.Combine(Path.GetTempPath(), Path.GetRandomFileName())).FullName
     End Function
@@ -120,12 +131,7 @@ Public Class InstallerTests
         Dim server As Process = Run(New ProcessStartInfo("mono", $"""{Path.Combine(Bin, "VendorServer.exe")}"" ""{served}"" {port}") With {.RedirectStandardOutput = True})
         server.StandardOutput.ReadLine()
         For round As Integer = 1 To 2 ' the second time the install folder is already there
-            Dim installer As Process = StartInstaller(desktop)
-            ClickAt(680, 400)
-            Dim box As String = Xdotool("search --sync --name ""^Kurulum ba""")
-            Assert.Equal("Kurulum başarıyla tamamlandı!", Xdotool("getwindowname " & box))
-            Xdotool($"windowfocus --sync {box} key Return")
-            Assert.True(installer.WaitForExit(15000))
+            Assert.Equal("Kurulum başarıyla tamamlandı!", RunSetup(desktop))
             Assert.Equal(InstallerResources.xl, File.ReadAllBytes(Path.Combine(folder, "xl.resfil")))
             Assert.Equal(InstallerResources.xl1, File.ReadAllBytes(Path.Combine(folder, "xl.resmap")))
             Assert.Equal(InsPat, GetSetting("AHOBXL", "PATH", "RESFILE"))
@@ -133,11 +139,6 @@ Public Class InstallerTests
             File.Delete(Path.Combine(desktop, "AHOB XL.exe"))
         Next
         File.Delete(Path.Combine(served, "AHOBXL", "AHOBXL.zip")) ' the server now answers 404: the setup must say that it failed
-        Dim failing As Process = StartInstaller(desktop)
-        ClickAt(680, 400)
-        Dim failed As String = Xdotool("search --sync --name ""^Kurulum ba""")
-        Assert.Equal("Kurulum başarısız oldu!", Xdotool("getwindowname " & failed))
-        Xdotool($"windowfocus --sync {failed} key Return")
-        Assert.True(failing.WaitForExit(15000))
+        Assert.Equal("Kurulum başarısız oldu!", RunSetup(desktop))
     End Sub
 End Class
