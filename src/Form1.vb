@@ -17,22 +17,22 @@ Public Class Form1
         LbInstallPath.Text = "Kurulum Yeri : " + InsPat + "\"
     End Sub
 
-    Private Sub ColseHandlerEnter(sender As Object, e As EventArgs) Handles LbClose.MouseEnter
+    Private Sub LbClose_MouseEnter(sender As Object, e As EventArgs) Handles LbClose.MouseEnter
         sender.image = My.Resources.xlsetup_close_hover
     End Sub
-    Private Sub ColseHandlerLeave(sender As Object, e As EventArgs) Handles LbClose.MouseLeave
+    Private Sub LbClose_MouseLeave(sender As Object, e As EventArgs) Handles LbClose.MouseLeave
         sender.image = My.Resources.xlsetup_close_normal
     End Sub
-    Private Sub ColseHandlerEnterExit(sender As Object, e As EventArgs) Handles LbExit.MouseEnter
+    Private Sub LbExit_MouseEnter(sender As Object, e As EventArgs) Handles LbExit.MouseEnter
         sender.image = My.Resources.xlsetup_exit_hover
     End Sub
-    Private Sub ColseHandlerLeaveExit(sender As Object, e As EventArgs) Handles LbExit.MouseLeave
+    Private Sub LbExit_MouseLeave(sender As Object, e As EventArgs) Handles LbExit.MouseLeave
         sender.image = My.Resources.xlsetup_exit_normal
     End Sub
-    Private Sub ColseHandlerEnterStart(sender As Object, e As EventArgs) Handles LbStart.MouseEnter
+    Private Sub LbStart_MouseEnter(sender As Object, e As EventArgs) Handles LbStart.MouseEnter
         sender.image = My.Resources.xlsetup_start_hover
     End Sub
-    Private Sub ColseHandlerLeaveStart(sender As Object, e As EventArgs) Handles LbStart.MouseLeave
+    Private Sub LbStart_MouseLeave(sender As Object, e As EventArgs) Handles LbStart.MouseLeave
         sender.image = My.Resources.xlsetup_start_normal
     End Sub
     Private Sub LbClose_Click(sender As Object, e As EventArgs) Handles LbClose.Click, LbExit.Click
