@@ -3,7 +3,7 @@ Imports System.IO
 
 Public Class Form1
 
-    Dim InsPat As String = ""
+    Dim InstallPath As String = ""
     Dim WithEvents Client As New WebClient
 
     Public Sub New()
@@ -13,8 +13,8 @@ Public Class Form1
     End Sub
 
     Private Sub Form1_Load(sender As Object, e As EventArgs) Handles MyBase.Load
-        InsPat = My.Computer.FileSystem.SpecialDirectories.ProgramFiles + "\AHOB XL"
-        LbInstallPath.Text = "Kurulum Yeri : " + InsPat + "\"
+        InstallPath = My.Computer.FileSystem.SpecialDirectories.ProgramFiles + "\AHOB XL"
+        LbInstallPath.Text = "Kurulum Yeri : " + InstallPath + "\"
     End Sub
 
     Private Sub LbClose_MouseEnter(sender As Object, e As EventArgs) Handles LbClose.MouseEnter
@@ -41,12 +41,12 @@ Public Class Form1
     Private Sub StartSetup(sender As Object, e As EventArgs) Handles LbStart.Click
         sender.enabled = False
         LbExit.Enabled = False
-        If Not Directory.Exists(InsPat) Then
-            Directory.CreateDirectory(InsPat)
+        If Not Directory.Exists(InstallPath) Then
+            Directory.CreateDirectory(InstallPath)
         End If
-        File.WriteAllBytes(InsPat + "\xl.resfil", My.Resources.xl)
-        File.WriteAllBytes(InsPat + "\xl.resmap", My.Resources.xl1)
-        SaveSetting("AHOBXL", "PATH", "RESFILE", InsPat)
+        File.WriteAllBytes(InstallPath + "\xl.resfil", My.Resources.xl)
+        File.WriteAllBytes(InstallPath + "\xl.resmap", My.Resources.xl1)
+        SaveSetting("AHOBXL", "PATH", "RESFILE", InstallPath)
         StartUpdate()
     End Sub
 

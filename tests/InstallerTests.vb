@@ -12,7 +12,7 @@ Imports Xunit
 Public Class InstallerTests
     Implements IDisposable
     Private Shared ReadOnly Bin As String = AppDomain.CurrentDomain.BaseDirectory
-    Private Shared ReadOnly InsPat As String = FileIO.SpecialDirectories.ProgramFiles + "\AHOB XL"
+    Private Shared ReadOnly InstallPath As String = FileIO.SpecialDirectories.ProgramFiles + "\AHOB XL"
     Private ReadOnly Started As New List(Of Process)
 
     Private Shared Function Xdotool(args As String) As String
@@ -84,7 +84,7 @@ Public Class InstallerTests
     Public Sub StartShowsTheWindowWithTheInstallPath()
         StartInstaller(NewFolder())
         Dim label As String = Xdotool("search --sync --name ""^Kurulum Yeri""")
-        Assert.Equal("Kurulum Yeri : " & InsPat & "\", Xdotool("getwindowname " & label))
+        Assert.Equal("Kurulum Yeri : " & InstallPath & "\", Xdotool("getwindowname " & label))
     End Sub
 
     <Fact>
@@ -134,7 +134,7 @@ Public Class InstallerTests
             Assert.Equal("Kurulum başarıyla tamamlandı!", RunSetup(desktop))
             Assert.Equal(InstallerResources.xl, File.ReadAllBytes(Path.Combine(folder, "xl.resfil")))
             Assert.Equal(InstallerResources.xl1, File.ReadAllBytes(Path.Combine(folder, "xl.resmap")))
-            Assert.Equal(InsPat, GetSetting("AHOBXL", "PATH", "RESFILE"))
+            Assert.Equal(InstallPath, GetSetting("AHOBXL", "PATH", "RESFILE"))
             Assert.Equal(program, File.ReadAllBytes(Path.Combine(desktop, "AHOB XL.exe")))
             File.Delete(Path.Combine(desktop, "AHOB XL.exe"))
         Next
