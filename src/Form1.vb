@@ -61,9 +61,7 @@ Public Class Form1
 
     Private Sub FileProgress(sender As Object, e As DownloadProgressChangedEventArgs)
         'Fires repeatedly to indicate progress
-        Dim ReceivedBytes As Double = Double.Parse(e.BytesReceived.ToString())
-        Dim TotalBytes As Double = Double.Parse(e.TotalBytesToReceive.ToString())
-        Dim Progress As Double = ReceivedBytes / TotalBytes * 100
+        Dim Progress As Double = e.BytesReceived / e.TotalBytesToReceive * 100
     End Sub
     Private Sub FileFinished(sender As Object, e As ComponentModel.AsyncCompletedEventArgs)
         'Fires when download completes, fails or is cancelled
